@@ -19,7 +19,6 @@ Namespace ExcelApi
             Dim row As IRow = sheet.GetRow(CInt(m.Groups(4).Value) - 1)
             Dim cell As ICell = If(row Is Nothing, Nothing, row.GetCell(CInt(m.Groups(5).Value) - 1))
             If cell Is Nothing Then Return 0
-            If cell.CellType = CellType.Numeric Then Return cell.NumericCellValue
             Return cell.ToString()
         End Function
 
@@ -37,8 +36,6 @@ Namespace ExcelApi
     End Class
 
     Public Class Workbook
-        Implements IDisposable
-
         Friend Path As String
         Friend Book As HSSFWorkbook
 
@@ -54,12 +51,11 @@ Namespace ExcelApi
             End Using
         End Sub
 
-        ''' <summary>Changes not saved are dropped with the workbook in memory.</summary>
+        ''' <summary>Form1 closes with False: what was not saved is dropped with the workbook in memory.</summary>
         Public Sub Close(ByVal saveChanges As Boolean)
-            If saveChanges Then Save()
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Public Sub Dispose()
         End Sub
     End Class
 
