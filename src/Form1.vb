@@ -259,7 +259,8 @@ Public Class Form1
 
         End Try
         ' AutoCAD's /b switch runs this script once the program has started.
-        strpath = "/b " & strpath & "appleqdpt.scr"
+        ' The path is quoted, so a folder with spaces stays one argument.
+        strpath = "/b """ & strpath & "appleqdpt.scr"""
         Try
             System.Diagnostics.Process.Start(qdlst(listindex), strpath)
             ' The form closes only after Process.Start succeeds. On failure it stays open so
@@ -361,7 +362,10 @@ Public Class Form1
                     w3.Dispose()
                 End Using
             Catch ex As Exception
-
+                ' Not saved: the box stays editable so the user can try again.
+                xg.Text = "保存公司名称"
+                gsmc.Enabled = True
+                MsgBox("公司名称保存失败：" & ex.Message)
             End Try
 
         End If

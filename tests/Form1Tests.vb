@@ -28,6 +28,20 @@ Public Class Form1Tests
         Return form
     End Function
 
+    ''' <summary>Answers the next message box once it shows; returns how many were answered.</summary>
+    Private Function AnswerTheMessage() As Func(Of Integer)
+        Dim answered As Integer = 0
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+        AddHandler timer.Tick, Sub()
+                                   For Each box As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Where(Function(f) f IsNot form).ToArray()
+                                       box.Close()
+                                       answered += 1
+                                       timer.Dispose()
+                                   Next
+                               End Sub
+        Return Function() answered
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         form.Dispose()
         Registry.CurrentUser.DeleteSubKeyTree(AutoCAD & "R18.0\ACAD-8001:804", False)
@@ -71,7 +85,11 @@ Public Class Form1Tests
         File.Delete(Path.Combine(folder, "模板C.xls"))
         Start().xg.PerformClick()
         form.gsmc.Text = "红苹果装饰公司"
+        Dim answered As Func(Of Integer) = AnswerTheMessage()
         form.xg.PerformClick()
+        Assert.Equal(1, answered())
+        Assert.True(form.gsmc.Enabled)
+        Assert.Equal("保存公司名称", form.xg.Text)
         Assert.Equal("某某装饰工程有限公司", form.excelvalue(form.strfilepath, "模板A.xls", "报价", "1", "1"))
         Assert.Equal("某某装饰工程有限公司", form.excelvalue(form.strfilepath, "模板B.xls", "报价", "1", "1"))
     End Sub
@@ -92,6 +110,21 @@ Public Class Form1Tests
         Dim startup As String = System.Windows.Forms.Application.StartupPath
         Assert.Equal({"(setvar ""USERS5"" """ & startup.Replace("\", "\\") & """)", "(load """ & startup.Replace("\", "\\") & "\\appleys.vlx"")"},
                      File.ReadAllLines(Path.Combine(startup, "appleqdpt.scr")))
+    End Sub
+
+    <Fact>
+    Public Sub LaunchHandsAcadTheScriptPathAsOneArgument()
+        Dim acad As String = Path.Combine(folder, "acad.exe")
+        File.WriteAllText(acad, "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > ""$0.part"" && mv ""$0.part"" """ & acad & ".args""" & vbLf)
+        Process.Start("chmod", "+x " & acad).WaitForExit()
+        Register("R18.0\ACAD-8001:804", folder)
+        Start().qd.PerformClick()
+        Dim waited As Integer = 0
+        While Not File.Exists(acad & ".args") AndAlso waited < 100
+            Threading.Thread.Sleep(100)
+            waited += 1
+        End While
+        Assert.Equal({"/b", System.Windows.Forms.Application.StartupPath & "\appleqdpt.scr"}, File.ReadAllLines(acad & ".args"))
     End Sub
 
     <Fact>
