@@ -31,9 +31,9 @@ Public Class Form1Tests
     ''' <summary>Answers the next message box once it shows; returns how many were answered.</summary>
     Private Function AnswerTheMessage() As Func(Of Integer)
         Dim answered As Integer = 0
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+        Dim timer As New Timer With {.Interval = 100, .Enabled = True}
         AddHandler timer.Tick, Sub()
-                                   For Each box As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Where(Function(f) f IsNot form).ToArray()
+                                   For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form).ToArray()
                                        box.Close()
                                        answered += 1
                                        timer.Dispose()
@@ -107,7 +107,7 @@ Public Class Form1Tests
     Public Sub LaunchWritesTheScriptStartsAcadAndCloses()
         Start().qd.PerformClick()
         Assert.True(form.IsDisposed)
-        Dim startup As String = System.Windows.Forms.Application.StartupPath
+        Dim startup As String = Application.StartupPath
         Assert.Equal({"(setvar ""USERS5"" """ & startup.Replace("\", "\\") & """)", "(load """ & startup.Replace("\", "\\") & "\\appleys.vlx"")"},
                      File.ReadAllLines(Path.Combine(startup, "appleqdpt.scr")))
     End Sub
@@ -124,7 +124,7 @@ Public Class Form1Tests
             Threading.Thread.Sleep(100)
             waited += 1
         End While
-        Assert.Equal({"/b", System.Windows.Forms.Application.StartupPath & "\appleqdpt.scr"}, File.ReadAllLines(acad & ".args"))
+        Assert.Equal({"/b", Application.StartupPath & "\appleqdpt.scr"}, File.ReadAllLines(acad & ".args"))
     End Sub
 
     <Fact>
