@@ -30,7 +30,6 @@ Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '获取注册表信息（CAD版本启动命令行）
-        Dim xcount As Integer = 0
         Dim mycurrentuser As Microsoft.Win32.RegistryKey
         Dim RKey As Microsoft.Win32.RegistryKey
         Dim strautocadpath As String
@@ -234,7 +233,6 @@ Public Class Form1
 
     Private Sub qd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles qd.Click
         Dim listindex As Integer = lst1.SelectedIndex
-        Dim strlxb As String
         Dim strdj2 As String
         Dim strpath As String = Application.StartupPath
         ' Taken before the backslash is appended, so USERS5 holds the folder with no trailing
