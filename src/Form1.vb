@@ -23,8 +23,8 @@ Public Class Form1
         ' caller shows it as text.
         If Dir(path & filename) = "" Then Return "无法找到指定的Excel文件"
 
-        Dim strRH_Cost As String = "'" & path & "[" & filename & "]" & apsheet & "'!" & "R" & h & "C" & l
-        excelvalue = excelapp.ExecuteExcel4Macro(strRH_Cost)
+        Dim strreference As String = "'" & path & "[" & filename & "]" & apsheet & "'!" & "R" & h & "C" & l
+        excelvalue = excelapp.ExecuteExcel4Macro(strreference)
 
     End Function
 
@@ -233,17 +233,17 @@ Public Class Form1
 
     Private Sub qd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles qd.Click
         Dim listindex As Integer = lst1.SelectedIndex
-        Dim strdj2 As String
+        Dim strload As String
         Dim strpath As String = Application.StartupPath
         ' Taken before the backslash is appended, so USERS5 holds the folder with no trailing
         ' backslash.
         Dim users5 As String = strpath
         If Microsoft.VisualBasic.Right(strpath, 1) <> "\" Then strpath = strpath & "\"
-        strdj2 = """" & strpath & "appleys.vlx" & """"
+        strload = """" & strpath & "appleys.vlx" & """"
         ' AutoLISP strings treat a backslash as an escape, so every backslash is doubled. For
         ' example, C:\App\ gives (load "C:\\App\\appleys.vlx").
-        strdj2 = strdj2.Replace("\", "\\")
-        strdj2 = "(load " & strdj2 & ")"
+        strload = strload.Replace("\", "\\")
+        strload = "(load " & strload & ")"
         Try
             ' The script is overwritten on each launch. It is written in the system ANSI code
             ' page, not UTF-8.
@@ -251,7 +251,7 @@ Public Class Form1
                 ' USERS5 is set before the load line, so it is already in place when appleys.vlx
                 ' runs.
                 writer.WriteLine("(setvar " & """USERS5""" & " " & """" & users5.Replace("\", "\\") & """" & ")")
-                writer.WriteLine(strdj2)
+                writer.WriteLine(strload)
             End Using
         Catch
 
